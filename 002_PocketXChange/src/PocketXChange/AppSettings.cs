@@ -1,0 +1,70 @@
+namespace PocketXChange {
+    using System;
+    using System.Reflection;
+    using System.Windows.Forms;
+
+    public class AppSettings {
+        private PocketXMLSettings.Settings mAppSetting;
+        
+        public AppSettings() {
+            // Create the settings so we are ready to create/read settings
+            Assembly executingAssembly = System.Reflection.Assembly.GetExecutingAssembly();
+            // The full assembly name has the form "Name, Version=..., Culture=...,
+            // PublicKeyToken=...". Only the first part is kept.
+            String assemblyName = executingAssembly.GetName().ToString();
+            string[] sAssembly = assemblyName.Split(',');
+            String appName = sAssembly[0];
+            // The settings store is keyed by the assembly's simple name, so renaming the assembly
+            // leaves previously saved values unread.
+            mAppSetting = new PocketXMLSettings.Settings(appName);
+        }
+// Retrieving Individual Values
+        public String[,] getCurrencyTable() {
+				String[,] mCurrencyTable = mAppSetting.GetSettingAll("Currencies");
+				return mCurrencyTable;
+		}
+        public Boolean saveCurrencyTable(String[,] mstrCurrencyTable) {
+            try {
+                // Row i holds the currency code in column 0 and the rate text in column 1. Rows
+                // are written one by one, so an exception partway leaves the earlier rows saved.
+                for (Int32 i = 0; i < mstrCurrencyTable.GetLength(0); i++) {
+                    mAppSetting.SaveSettingStr("Currencies", mstrCurrencyTable[i, 0], mstrCurrencyTable[i, 1]);
+                }
+                return true;
+            }
+            catch (Exception e) {
+                MessageBox.Show("Error saving new currency rates: " + e.Message, "Error");
+                return false;
+            }
+        }
+        public String getLastFromCurrency() {
+            // Falls back to GBP when nothing has been saved yet.
+            String mstrFromCurrency = mAppSetting.GetSettingStr("LastUsed", "FromCurrency", "GBP");
+            return mstrFromCurrency;
+        }
+        public void saveLastFromCurrency(String vStrCurrencyCode) {
+            mAppSetting.SaveSettingStr("LastUsed", "FromCurrency", vStrCurrencyCode);
+        }
+        public String getLastToCurrency() {
+            String mstrToCurrency = mAppSetting.GetSettingStr("LastUsed", "ToCurrency", "EUR");
+            return mstrToCurrency;
+        }
+        public void saveLastToCurrency(String vStrCurrencyCode) {
+            mAppSetting.SaveSettingStr("LastUsed", "ToCurrency", vStrCurrencyCode);
+        }
+        public String getLastUpdatedDate() {
+            // Empty until the first successful update.
+            String mstrDate = mAppSetting.GetSettingStr("General", "UpdatedDate", "");
+            return mstrDate;
+        }
+        public void saveLastUpdatedDate(String vStrDate) {
+            mAppSetting.SaveSettingStr("General", "UpdatedDate", vStrDate);
+        }
+        public String getCurrencyRate(String strCurrency) {
+            // An unknown code yields "0". calculateCurrencyConversion treats a rate that is not
+            // positive as an error.
+            String mstrCurrencyRate = mAppSetting.GetSettingStr("Currencies", strCurrency, "0");
+            return mstrCurrencyRate;
+        }
+    }
+}
