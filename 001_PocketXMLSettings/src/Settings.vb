@@ -22,10 +22,10 @@ Public Class Settings
   Private m_xmlDocument As XmlDocument
 
   ''' <summary>
-  ''' The program's own folder, taken from the executing assembly's CodeBase, so a bare file name
-  ''' resolves beside the program.
+  ''' The program's own folder, taken from the executing assembly's CodeBase (a file: URI, read as a
+  ''' local path), so a bare file name resolves beside the program.
   ''' </summary>
-  Private m_strCurrentDirectory = New System.IO.FileInfo(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase).DirectoryName
+  Private m_strCurrentDirectory = New System.IO.FileInfo(New Uri(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath).DirectoryName
 
   Public Sub New(ByVal AppName As String)
 
