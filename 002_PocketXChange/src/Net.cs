@@ -37,6 +37,8 @@ public class Net
 			finally
         {
             HttpWReq = null;
+            // An unclosed response keeps its connection, and later requests wait for it.
+            if (HttpWResp != null) HttpWResp.Close();
              HttpWResp = null;
         }
 
