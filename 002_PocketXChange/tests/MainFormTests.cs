@@ -56,7 +56,7 @@ namespace PocketXChange.Tests
             KeyPressEventArgs letter = new KeyPressEventArgs('a');
             Assert.Equal(new[] { "Please only enter numbers" }, Ui.Answering(() => Ui.Call(form, "txtAmount_KeyPress", form, letter)));
             Assert.True(letter.Handled);
-            foreach (string amount in new[] { "", ".5", "1-2" })
+            foreach (string amount in new[] { "", ".5", "1.2.3" })
             {
                 Ui.Get<TextBox>(form, "txtAmount").Text = amount;
                 Assert.Equal(new[] { "Please enter a valid amount to convert" }, Ui.Answering(() => Ui.Click(form, "btnGo1")));
@@ -82,6 +82,7 @@ namespace PocketXChange.Tests
             Ui.Get<ComboBox>(form, "cbFromCurrency").SelectedItem = "USD";
             Ui.Get<ComboBox>(form, "cbToCurrency").SelectedItem = "LKL";
             Ui.Get<MenuItem>(form, "menuItem1").PerformClick();
+            // Handles here the quit that Exit posts, before a later test's message box would.
             Application.DoEvents();
             MainForm next = new MainForm();
             Assert.Equal("USD", Ui.Get<ComboBox>(next, "cbFromCurrency").SelectedItem);
