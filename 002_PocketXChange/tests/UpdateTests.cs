@@ -52,6 +52,15 @@ namespace PocketXChange.Tests
         }
 
         [Fact]
+        public void UpdateUnderACommaCultureStoresRatesThatConvert()
+        {
+            System.Threading.Thread.CurrentThread.CurrentUICulture = new System.Globalization.CultureInfo("de-DE");
+            CurrencyTools tools = new CurrencyTools();
+            Assert.True(tools.UpdateCurrencies());
+            Assert.Equal("4.1", tools.calculateCurrencyConversion("GBP", "LKL", "1"));
+        }
+
+        [Fact]
         public void UpdateWithoutTheWebFailsAndKeepsNoRates()
         {
             service.Close();

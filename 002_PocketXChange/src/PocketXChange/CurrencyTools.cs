@@ -35,8 +35,8 @@ namespace PocketXChange {
         
         public CurrencyTools() {
             this.mAppSettings = new AppSettings();
-            // The device UI culture decides the decimal separator used when parsing service rates,
-            // stored rates and typed amounts.
+            // The device UI culture decides the decimal separator used when writing and parsing
+            // stored rates and typed amounts. The service's rates always use a dot.
             this.mCulture = CultureInfo.CurrentUICulture;
         }
         
@@ -105,7 +105,7 @@ namespace PocketXChange {
                                     quantity = Convert.ToInt32(childNode.InnerText);
                                     break;
                                 case "rate":
-                                    rate = Convert.ToDecimal(childNode.InnerText, this.mCulture);
+                                    rate = Convert.ToDecimal(childNode.InnerText, CultureInfo.InvariantCulture);
                                     break;
                             }
                         }
@@ -114,7 +114,7 @@ namespace PocketXChange {
                         // Stores the rate for a single unit. For example, a rate of 3.4528 quoted
                         // per quantity 10 stores 0.34528. A quantity of 0 throws
                         // DivideByZeroException, which the catch below handles.
-                        this.mstrCurrencyTable[result, 1] = Convert.ToString(rate / quantity);
+                        this.mstrCurrencyTable[result, 1] = Convert.ToString(rate / quantity, this.mCulture);
                         result++;
                     }
 
@@ -124,7 +124,7 @@ namespace PocketXChange {
                     this.mstrCurrencyTable[result, 1] = "1";
                     
                     Boolean blnSaveOk = this.mAppSettings.saveCurrencyTable(this.mstrCurrencyTable);
-                    this.mAppSettings.saveLastUpdatedDate(System.DateTime.Now.ToString());
+                    if (blnSaveOk) this.mAppSettings.saveLastUpdatedDate(System.DateTime.Now.ToString());
                     return blnSaveOk;
                 }
                 catch (Exception e) {
