@@ -38,7 +38,7 @@ Public Class Settings
 
 
     ' check if settingsfile has a path in it
-    If SettingsFile.IndexOf("\") > 0 Then
+    If SettingsFile.IndexOf("\") >= 0 Then
       XMLFileName = SettingsFile
     Else
       XMLFileName = m_strCurrentDirectory & "\" & SettingsFile
@@ -313,10 +313,11 @@ Public Class Settings
 
   Private Sub _OpenXMLFile()
 
-    ' Any load failure is ignored; the first save builds the root element if the document has
-    ' none.
+    ' Any load failure is ignored, and the file is closed; the first save builds the root element
+    ' if the document has none.
+    Dim fih As XmlTextReader = Nothing
     Try
-      Dim fih As XmlTextReader = New XmlTextReader(XMLFileName)
+      fih = New XmlTextReader(XMLFileName)
       ' Loading does not fetch external resources referenced by the file.
       fih.XmlResolver = Nothing
       m_xmlDocument = New XmlDocument
@@ -324,6 +325,7 @@ Public Class Settings
       fih.Close()
       fih = Nothing
     Catch
+      If Not (fih Is Nothing) Then fih.Close()
     End Try
 
   End Sub

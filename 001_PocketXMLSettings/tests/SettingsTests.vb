@@ -20,6 +20,13 @@ Public Class SettingsTests
     Assert.Equal(0, reader.GetSettingInt("General", "Text", 7))
     Assert.Equal("none", reader.GetSettingStr("Missing", "Name", "none"))
     Assert.Equal(7, reader.GetSettingInt("General", "Missing", 7))
+
+    ' A file given with its full path, as a device path that starts with a backslash, is kept there.
+    Dim named As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Named.xml")
+    File.Delete(named)
+    writer = New PocketXMLSettings.Settings("SettingsTests", named.Replace("/", "\"))
+    writer.SaveSettingStr("General", "Name", "named")
+    Assert.True(File.Exists(named))
   End Sub
 
   <Fact>
