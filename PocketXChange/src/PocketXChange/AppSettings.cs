@@ -20,8 +20,7 @@ namespace PocketXChange {
         }
 // Retrieving Individual Values
         public String[,] getCurrencyTable() {
-				String[,] mCurrencyTable = mAppSetting.GetSettingAll("Currencies");
-				return mCurrencyTable;
+				return mAppSetting.GetSettingAll("Currencies");
 		}
         public Boolean saveCurrencyTable(String[,] mstrCurrencyTable) {
             try {
@@ -39,23 +38,20 @@ namespace PocketXChange {
         }
         public String getLastFromCurrency() {
             // Falls back to GBP when nothing has been saved yet.
-            String mstrFromCurrency = mAppSetting.GetSettingStr("LastUsed", "FromCurrency", "GBP");
-            return mstrFromCurrency;
+            return mAppSetting.GetSettingStr("LastUsed", "FromCurrency", "GBP");
         }
         public void saveLastFromCurrency(String vStrCurrencyCode) {
             mAppSetting.SaveSettingStr("LastUsed", "FromCurrency", vStrCurrencyCode);
         }
         public String getLastToCurrency() {
-            String mstrToCurrency = mAppSetting.GetSettingStr("LastUsed", "ToCurrency", "EUR");
-            return mstrToCurrency;
+            return mAppSetting.GetSettingStr("LastUsed", "ToCurrency", "EUR");
         }
         public void saveLastToCurrency(String vStrCurrencyCode) {
             mAppSetting.SaveSettingStr("LastUsed", "ToCurrency", vStrCurrencyCode);
         }
         public String getLastUpdatedDate() {
             // Empty until the first successful update.
-            String mstrDate = mAppSetting.GetSettingStr("General", "UpdatedDate", "");
-            return mstrDate;
+            return mAppSetting.GetSettingStr("General", "UpdatedDate", "");
         }
         public void saveLastUpdatedDate(String vStrDate) {
             mAppSetting.SaveSettingStr("General", "UpdatedDate", vStrDate);
@@ -63,8 +59,7 @@ namespace PocketXChange {
         public String getCurrencyRate(String strCurrency) {
             // An unknown code yields "0". calculateCurrencyConversion treats a rate that is not
             // positive as an error.
-            String mstrCurrencyRate = mAppSetting.GetSettingStr("Currencies", strCurrency, "0");
-            return mstrCurrencyRate;
+            return mAppSetting.GetSettingStr("Currencies", strCurrency, "0");
         }
     }
 }

@@ -48,7 +48,7 @@ namespace PocketXChange {
             return this.mAppSettings.getCurrencyTable();
         }
         public String getLastUpdatedDate() {
-            return this.mAppSettings.getLastUpdatedDate(); ;
+            return this.mAppSettings.getLastUpdatedDate();
         }
         public String getLastFromCurrency() {
             return this.mAppSettings.getLastFromCurrency();

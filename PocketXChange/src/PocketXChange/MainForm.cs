@@ -332,7 +332,7 @@ namespace PocketXChange
 				// Only a culture decimal separator after the first character sends the text to the
 				// decimal parse. Anything else, including a separator at position 0, must parse as
 				// a whole Int64.
-				if (str.IndexOf(System.Globalization.CultureInfo.CurrentUICulture.NumberFormat.CurrencyDecimalSeparator.ToString())>0)
+				if (str.IndexOf(System.Globalization.CultureInfo.CurrentUICulture.NumberFormat.CurrencyDecimalSeparator)>0)
 					Convert.ToDecimal (str, System.Globalization.CultureInfo.CurrentUICulture.NumberFormat);
 				else
 					Convert.ToInt64 (str);
@@ -385,7 +385,7 @@ namespace PocketXChange
 
 			// The period key shows the culture's currency decimal separator, the same string that
 			// btnPeriod_Click_1 appends and isValidNumber looks for.
-			btnPeriod.Text = System.Globalization.CultureInfo.CurrentUICulture.NumberFormat.CurrencyDecimalSeparator.ToString();
+			btnPeriod.Text = System.Globalization.CultureInfo.CurrentUICulture.NumberFormat.CurrencyDecimalSeparator;
 		}
 
 		private int getSelectedIndexByValue(System.Windows.Forms.ComboBox rComboBox, String vstrValue)
@@ -605,7 +605,7 @@ namespace PocketXChange
 		{
 			// Appends the culture separator rather than '.', so the amount keeps parsing as a
 			// decimal in isValidNumber.
-			txtAmount.Text = txtAmount.Text + System.Globalization.CultureInfo.CurrentUICulture.NumberFormat.CurrencyDecimalSeparator.ToString();
+			txtAmount.Text = txtAmount.Text + System.Globalization.CultureInfo.CurrentUICulture.NumberFormat.CurrencyDecimalSeparator;
 			txtAmount.SelectionStart = txtAmount.Text.Length;
 		}
 
