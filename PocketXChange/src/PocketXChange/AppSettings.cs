@@ -22,12 +22,12 @@ namespace PocketXChange {
         public String[,] getCurrencyTable() {
 				return mAppSetting.GetSettingAll("Currencies");
 		}
-        public Boolean saveCurrencyTable(String[,] mstrCurrencyTable) {
+        public Boolean saveCurrencyTable(String[,] vstrCurrencyTable) {
             try {
                 // Row i holds the currency code in column 0 and the rate text in column 1. Rows
                 // are written one by one, so an exception partway leaves the earlier rows saved.
-                for (Int32 i = 0; i < mstrCurrencyTable.GetLength(0); i++) {
-                    mAppSetting.SaveSettingStr("Currencies", mstrCurrencyTable[i, 0], mstrCurrencyTable[i, 1]);
+                for (Int32 i = 0; i < vstrCurrencyTable.GetLength(0); i++) {
+                    mAppSetting.SaveSettingStr("Currencies", vstrCurrencyTable[i, 0], vstrCurrencyTable[i, 1]);
                 }
                 return true;
             }

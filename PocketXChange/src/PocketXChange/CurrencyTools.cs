@@ -83,7 +83,7 @@ namespace PocketXChange {
                     String currency;
                     Int32 quantity;
                     Decimal rate;
-                    Int32 result = 0;
+                    Int32 row = 0;
 
                     // One row per rate entry, plus one spare row for the base currency appended
                     // after the loop.
@@ -110,18 +110,18 @@ namespace PocketXChange {
                             }
                         }
 
-                        this.mstrCurrencyTable[result, 0] = currency;
+                        this.mstrCurrencyTable[row, 0] = currency;
                         // Stores the rate for a single unit. For example, a rate of 3.4528 quoted
                         // per quantity 10 stores 0.34528. A quantity of 0 throws
                         // DivideByZeroException, which the catch below handles.
-                        this.mstrCurrencyTable[result, 1] = Convert.ToString(rate / quantity, this.mCulture);
-                        result++;
+                        this.mstrCurrencyTable[row, 1] = Convert.ToString(rate / quantity, this.mCulture);
+                        row++;
                     }
 
                     // The base currency gets rate 1. Every other stored rate is expressed relative
                     // to it.
-                    this.mstrCurrencyTable[result, 0] = "LKL";
-                    this.mstrCurrencyTable[result, 1] = "1";
+                    this.mstrCurrencyTable[row, 0] = "LKL";
+                    this.mstrCurrencyTable[row, 1] = "1";
                     
                     Boolean blnSaveOk = this.mAppSettings.saveCurrencyTable(this.mstrCurrencyTable);
                     if (blnSaveOk) this.mAppSettings.saveLastUpdatedDate(System.DateTime.Now.ToString());
@@ -145,9 +145,9 @@ namespace PocketXChange {
                 if (fromCurrencyRate > 0 && toCurrencyRate > 0) {
                     // Rates are base-currency units per one unit. For example, with from = 4.0, to
                     // = 3.5 and amount = 10: 10 / 3.5 * 4.0 = 11.428..., shown as 11.43.
-                    Double mintAnswer = ammount / toCurrencyRate * fromCurrencyRate;
+                    Double answer = ammount / toCurrencyRate * fromCurrencyRate;
                     // Math.Round with digits rounds a midpoint to the even neighbour.
-                    mintAnswer = Math.Round(mintAnswer, 2);
+                    answer = Math.Round(answer, 2);
                     
                     // Examples are rebuilt only here. On the error paths the previous examples are
                     // left in place.
@@ -161,7 +161,7 @@ namespace PocketXChange {
                         "30 " + vstrFromCurrency + " = " + Math.Round((30 / toCurrencyRate * fromCurrencyRate), 2) + " " + vstrToCurrency + "\n" +
                         "50 " + vstrFromCurrency + " = " + Math.Round((50 / toCurrencyRate * fromCurrencyRate), 2) + " " + vstrToCurrency;
 
-                    return mintAnswer.ToString();
+                    return answer.ToString();
                 }
                 else {
                     // Callers get this text in place of a number and must check for it before
