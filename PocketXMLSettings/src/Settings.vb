@@ -58,13 +58,13 @@ Public Class Settings
   ' Delete Key from section, if KeyName is blank, then delete section
   Public Sub DeleteKey(ByVal SectionName As String, ByVal KeyName As String)
 
-    Dim node1 As XmlNode
+    Dim nodeKey As XmlNode
     Dim nodeSection As XmlNode
     Dim nodeItem As XmlNode
 
     ' find section
-    Dim xml2 As XmlNodeList = m_xmlDocument.GetElementsByTagName("Section")
-    For Each nodeItem In xml2
+    Dim xmlSections As XmlNodeList = m_xmlDocument.GetElementsByTagName("Section")
+    For Each nodeItem In xmlSections
       If nodeItem.Attributes("Name").Value = SectionName Then
         nodeSection = nodeItem
         Exit For
@@ -86,21 +86,21 @@ Public Class Settings
       ' find key
       For Each nodeItem In nodeSection.ChildNodes
         If nodeItem.Attributes("Name").Value = KeyName Then
-          node1 = nodeItem
+          nodeKey = nodeItem
           Exit For
         End If
       Next
 
-      If (node1 Is Nothing) Then Exit Sub
+      If (nodeKey Is Nothing) Then Exit Sub
 
-      nodeSection.RemoveChild(node1)
+      nodeSection.RemoveChild(nodeKey)
 
     End If
 
     ' Unlike _SaveSetting, a failed write here reaches the caller.
     m_xmlDocument.Save(XMLFileName)
 
-    node1 = Nothing
+    nodeKey = Nothing
     nodeSection = Nothing
 
   End Sub
@@ -109,11 +109,11 @@ Public Class Settings
   Public Sub DeleteSection(ByVal SectionName As String)
 
     ' get every section
-    Dim xml2 As XmlNodeList = m_xmlDocument.GetElementsByTagName("Section")
+    Dim xmlSections As XmlNodeList = m_xmlDocument.GetElementsByTagName("Section")
 
     Dim nodeSection As XmlNode
     Dim nodeItem As XmlNode
-    For Each nodeItem In xml2
+    For Each nodeItem In xmlSections
       If nodeItem.Attributes("Name").Value = SectionName Then
         nodeSection = nodeItem
         Exit For
@@ -138,14 +138,14 @@ Public Class Settings
     Dim iCnt As Integer
     Dim nodeSection As XmlNode
 
-    Dim xml2 As XmlNodeList = m_xmlDocument.GetElementsByTagName("Section")
+    Dim xmlSections As XmlNodeList = m_xmlDocument.GetElementsByTagName("Section")
 
-    If Not (xml2 Is Nothing) Then
+    If Not (xmlSections Is Nothing) Then
 
       ' With no sections this gives an empty array of length zero.
-      ReDim strArray(xml2.Count - 1)
+      ReDim strArray(xmlSections.Count - 1)
 
-      For Each nodeSection In xml2
+      For Each nodeSection In xmlSections
 
         ' add to array
         strArray(iCnt) = nodeSection.Attributes("Name").Value
@@ -156,7 +156,7 @@ Public Class Settings
     End If
 
     nodeSection = Nothing
-    xml2 = Nothing
+    xmlSections = Nothing
 
     ' return array
     Return strArray
@@ -172,31 +172,31 @@ Public Class Settings
 
 
     ' find section
-    Dim xml2 As XmlNodeList = m_xmlDocument.GetElementsByTagName("Section")
+    Dim xmlSections As XmlNodeList = m_xmlDocument.GetElementsByTagName("Section")
     Dim nodeSection As XmlNode
     Dim nodeItem As XmlNode
-    For Each nodeItem In xml2
+    For Each nodeItem In xmlSections
       If nodeItem.Attributes("Name").Value = SectionName Then
         nodeSection = nodeItem
         Exit For
       End If
     Next
 
-    Dim xml21 As XmlNodeList
+    Dim xmlKeys As XmlNodeList
 
     If Not (nodeSection Is Nothing) Then
 
       ' get every key
-      xml21 = nodeSection.ChildNodes
+      xmlKeys = nodeSection.ChildNodes
 
-      If Not (xml21 Is Nothing) Then
+      If Not (xmlKeys Is Nothing) Then
 
         ' One row per key: with two keys the array is 2 by 2, and (0,0) and (0,1) hold the first
         ' key's name and value.
-        ReDim strArray(xml21.Count - 1, 1)
+        ReDim strArray(xmlKeys.Count - 1, 1)
 
         Dim nodekey As XmlNode
-        For Each nodekey In xml21
+        For Each nodekey In xmlKeys
 
           ' add to array
           strArray(iCnt, 0) = nodekey.Attributes("Name").Value
@@ -210,7 +210,7 @@ Public Class Settings
 
     End If
 
-    xml21 = Nothing
+    xmlKeys = Nothing
     nodeSection = Nothing
 
     ' return array
@@ -266,14 +266,14 @@ Public Class Settings
   Private Function _GetSetting(ByVal SectionName As String, ByVal KeyName As String) As String
 
     Dim strResult As String
-    Dim node1 As XmlNode
+    Dim nodeKey As XmlNode
 
     ' find section
-    Dim xml1 As XmlNodeList = m_xmlDocument.GetElementsByTagName("Section")
+    Dim xmlSections As XmlNodeList = m_xmlDocument.GetElementsByTagName("Section")
 
     Dim nodesection As XmlNode
     Dim nodeItem As XmlNode
-    For Each nodeItem In xml1
+    For Each nodeItem In xmlSections
       ' GetElementsByTagName matches Section elements at any depth; the first one whose Name
       ' matches wins.
       If nodeItem.Attributes("Name").Value = SectionName Then
@@ -291,20 +291,20 @@ Public Class Settings
       ' find key
       For Each nodeItem In nodesection.ChildNodes
         If nodeItem.Attributes("Name").Value = KeyName Then
-          node1 = nodeItem
+          nodeKey = nodeItem
           Exit For
         End If
       Next
 
-      If (node1 Is Nothing) Then
+      If (nodeKey Is Nothing) Then
         strResult = NOTFOUND
       Else
-        strResult = node1.Attributes("Value").Value
+        strResult = nodeKey.Attributes("Value").Value
       End If
 
     End If
 
-    node1 = Nothing
+    nodeKey = Nothing
     nodesection = Nothing
 
     Return strResult
@@ -341,55 +341,55 @@ Public Class Settings
     End If
 
     ' find section
-    Dim xml2 As XmlNodeList = m_xmlDocument.GetElementsByTagName("Section")
+    Dim xmlSections As XmlNodeList = m_xmlDocument.GetElementsByTagName("Section")
 
-    Dim node2 As XmlNode
+    Dim nodeSection As XmlNode
     Dim nodeItem As XmlNode
-    For Each nodeItem In xml2
+    For Each nodeItem In xmlSections
       If nodeItem.Attributes("Name").Value = SectionName Then
-        node2 = nodeItem
+        nodeSection = nodeItem
         Exit For
       End If
     Next
 
-    If node2 Is Nothing Then
+    If nodeSection Is Nothing Then
       Try
-        node2 = m_xmlDocument.CreateNode(XmlNodeType.Element, "Section", "")
+        nodeSection = m_xmlDocument.CreateNode(XmlNodeType.Element, "Section", "")
         Dim nodeattribute As XmlAttribute = m_xmlDocument.CreateAttribute("Name")
         nodeattribute.Value = SectionName
-        node2.Attributes.SetNamedItem(nodeattribute)
+        nodeSection.Attributes.SetNamedItem(nodeattribute)
         ' A new section is appended as the last child of the root.
-        m_xmlDocument.DocumentElement.AppendChild(node2)
+        m_xmlDocument.DocumentElement.AppendChild(nodeSection)
       Catch
       End Try
     End If
 
     ' find key
-    Dim node1 As XmlNode
-    For Each nodeItem In node2.ChildNodes
+    Dim nodeKey As XmlNode
+    For Each nodeItem In nodeSection.ChildNodes
       If nodeItem.Attributes("Name").Value = KeyName Then
-        node1 = nodeItem
+        nodeKey = nodeItem
         Exit For
       End If
     Next
 
-    If node1 Is Nothing Then
+    If nodeKey Is Nothing Then
 
       Try
-        node1 = m_xmlDocument.CreateNode(XmlNodeType.Element, "Key", "")
+        nodeKey = m_xmlDocument.CreateNode(XmlNodeType.Element, "Key", "")
         Dim nodeattribute As XmlAttribute = m_xmlDocument.CreateAttribute("Name")
         nodeattribute.Value = KeyName
-        node1.Attributes.SetNamedItem(nodeattribute)
+        nodeKey.Attributes.SetNamedItem(nodeattribute)
         nodeattribute = m_xmlDocument.CreateAttribute("Value")
         nodeattribute.Value = Setting
-        node1.Attributes.SetNamedItem(nodeattribute)
-        node2.AppendChild(node1)
+        nodeKey.Attributes.SetNamedItem(nodeattribute)
+        nodeSection.AppendChild(nodeKey)
       Catch
       End Try
 
     Else
       ' update key
-      node1.Attributes("Value").Value = Setting
+      nodeKey.Attributes("Value").Value = Setting
     End If
 
     ' Every save rewrites the whole file; if writing fails, the change stays in memory only.
@@ -399,8 +399,8 @@ Public Class Settings
     End Try
 
     ' tidy up
-    node1 = Nothing
-    node2 = Nothing
+    nodeKey = Nothing
+    nodeSection = Nothing
 
   End Sub
 
