@@ -78,8 +78,7 @@ Public Class Settings
     ' if KeyName is 0 length then delete the section
     If KeyName.Length = 0 Then
       ' RemoveChild needs the section to be a direct child of the root element.
-      Dim nodeDoc As XmlNode = m_xmlDocument.DocumentElement()
-      nodeDoc.RemoveChild(nodeSection)
+      m_xmlDocument.DocumentElement.RemoveChild(nodeSection)
 
     Else
 
@@ -259,8 +258,7 @@ Public Class Settings
   End Sub
 
   Public Sub SaveSettingInt(ByVal SectionName As String, ByVal KeyName As String, ByVal Setting As Integer)
-    Dim str As String = CStr(Setting)
-    _SaveSetting(SectionName, KeyName, str)
+    _SaveSetting(SectionName, KeyName, CStr(Setting))
   End Sub
 
   Private Function _GetSetting(ByVal SectionName As String, ByVal KeyName As String) As String
